@@ -86,7 +86,7 @@ Public Class GBat
 
         ' The copy source is the folder the running assembly was loaded from.
         MyPath = System.IO.Path.GetDirectoryName( _
-            System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+            System.Reflection.Assembly.GetExecutingAssembly().Location)
 
         MyFilePath = "\Windows\GBattery.exe"
         MyShortCutPath = "\Windows\Desktop\Battery Status.lnk"
@@ -145,7 +145,7 @@ Public Class GBat
         ' Seconds are turned into whole hours by formatting to two decimals and cutting at the
         ' point. For example, 9000 s gives 2.50, which shows as "2". If the current culture's
         ' decimal separator is not ".", the whole string is kept.
-        Label_main_voltage.Text = Split(String.Format("{0:0.00}", pps.BatteryLifeTime / 3600), ".")(0)
+        Label_main_voltage.Text = Split(String.Format("{0:0.00}", GBattery_LifeTime / 3600), ".")(0)
         Label_main_consumed.Text = Split(String.Format("{0:0.00}", GBattery_LifeTimeWhenFull / 3600), ".")(0)
 
         PowerCheck = Convert.ToInt32(GetSystemPowerStatusEx2(pps2, Convert.ToUInt32(Marshal.SizeOf(pps2)), False))
