@@ -4,8 +4,8 @@ Public Class GBat
     Dim ZalnoLix_Grey As Color = Color.FromArgb(214, 211, 231)
 
     Dim GBattery_LifePercent As Integer = 0
-    Dim GBattery_LifeTime As Integer = 0
-    Dim GBattery_LifeTimeWhenFull As Integer = 0
+    Dim GBattery_LifeTime As UInteger = 0
+    Dim GBattery_LifeTimeWhenFull As UInteger = 0
 
     <DllImport("coredll", EntryPoint:="GetSystemPowerStatusEx")> _
     Private Shared Function GetSystemPowerStatusEx( _
@@ -116,7 +116,9 @@ Public Class GBat
 
         Else
             Try
-                SHCreateShortcut(MyShortCutPath, MyFilePath)
+                If SHCreateShortcut(MyShortCutPath, MyFilePath) = 0 Then
+                    MsgBox("Could not create the shortcut.")
+                End If
             Catch ex As Exception
                 MsgBox(ex.ToString)
             End Try
@@ -136,8 +138,8 @@ Public Class GBat
         ' in place, and they start at zero.
         If PowerCheck = 1 Then
             GBattery_LifePercent = pps.BatteryLifePercent
-            GBattery_LifeTime = CInt(pps.BatteryLifeTime)
-            GBattery_LifeTimeWhenFull = CInt(pps.BatteryFullLifeTime)
+            GBattery_LifeTime = pps.BatteryLifeTime
+            GBattery_LifeTimeWhenFull = pps.BatteryFullLifeTime
         End If
 
         Label_main.Text = String.Format("{0}%", GBattery_LifePercent)

@@ -82,6 +82,11 @@ Public Class GBatTests
     Public Sub GoodReadShowsPercentBarsAndHiddenValues()
         Using form = Started()
             AssertShowsTheSampleState(form)
+            ' On mains power the device gives the unsigned "unknown" life time, 0xFFFFFFFF s.
+            File.WriteAllText(StateFile, "BatteryLifePercent=100" & vbLf & "BatteryLifeTime=4294967295" & vbLf)
+            form.Battery_CheckStatus()
+            Assert.Equal("100%", form.Label_main.Text)
+            Assert.Equal("1193046", form.Label_main_voltage.Text)
         End Using
     End Sub
 
