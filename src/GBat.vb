@@ -132,7 +132,7 @@ Public Class GBat
         Dim pps2 As New SYSTEM_POWER_STATUS_EX2
         Dim PowerCheck As Integer
 
-        PowerCheck = Convert.ToInt32(GetSystemPowerStatusEx(pps, False))
+        PowerCheck = GetSystemPowerStatusEx(pps, False)
 
         ' A return of 1 means success. On failure the stored values from the last good read stay
         ' in place, and they start at zero.
@@ -150,7 +150,7 @@ Public Class GBat
         Label_main_voltage.Text = Split(String.Format("{0:0.00}", GBattery_LifeTime / 3600), ".")(0)
         Label_main_consumed.Text = Split(String.Format("{0:0.00}", GBattery_LifeTimeWhenFull / 3600), ".")(0)
 
-        PowerCheck = Convert.ToInt32(GetSystemPowerStatusEx2(pps2, Convert.ToUInt32(Marshal.SizeOf(pps2)), False))
+        PowerCheck = GetSystemPowerStatusEx2(pps2, Marshal.SizeOf(pps2), False)
 
         ' GetSystemPowerStatusEx2 returns the number of bytes it copied, so a value other than the
         ' full size leaves the backup label unchanged.
